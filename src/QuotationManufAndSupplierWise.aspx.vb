@@ -57,8 +57,8 @@ Partial Class PharmacyStore_QuotationManufAndSupplierWise
                     HidSupplierBasedItem.Value = "N"
                 End If
             End If
-            txtDtae.Value = Now.ToString("dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture)
-            txtExpiryDate.Value = Now.ToString("dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture)
+            txtDtae.Value = Now.ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture)
+            txtExpiryDate.Value = Now.ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture)
             Dim StoreParamsDt As DataTable = New PharmacyStoreBLL().GetInventorySettingsForHospital()
 
             StoreParams = New PharmacyStoreBLL().GetStoreParams(Session("StoreCounter"))
@@ -302,8 +302,8 @@ Partial Class PharmacyStore_QuotationManufAndSupplierWise
                 End If
             Else
 
-                txtDtae.Value = Now.ToString("dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture)
-                txtExpiryDate.Value = Now.ToString("dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture)
+                txtDtae.Value = Now.ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture)
+                txtExpiryDate.Value = Now.ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture)
 
                 Dim strQuotationNo As String = ""
                 strQuotationNo = New PharmacyStoreBLL().GetQuotationNoSupplierAndManufType(Session("StoreCounter"))

@@ -9,6 +9,7 @@ Namespace ASP
 
     Public Class pharmacystore_quotationmanufandsupplierwise_aspx
         Inherits Global.PharmacyStore_QuotationManufAndSupplierWise
+        Implements Global.System.Web.SessionState.IRequiresSessionState
 
         Private Const ItemBreak As String = vbCrLf & "                                            "
         Private Const FooterBreak As String = vbCrLf & "                                        "
