@@ -959,5 +959,10 @@ Partial Class PharmacyStore_QuotationManufAndSupplierWise
         DivDelete.Visible = False
     End Sub
 
+    Protected Sub btnResonDialogClose_Click(sender As Object, e As ImageClickEventArgs) Handles btnResonDialogClose.Click
+        txtReason.Value = ""
+        DivReasonDialog.Visible = False
+    End Sub
+
 
 End Class

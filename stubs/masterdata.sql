@@ -1,7 +1,7 @@
 -- Stand-in master data: what the rest of the hospital system keeps (hospital and store parameters, users and
 -- their rights, suppliers, manufacturers, items with the store's stock, taxes, financial years).
 insert into hospital values ('H1', 'CITY HOSPITAL', 2);
-insert into pharmacystore values ('ST1', 'H1', 'MAIN PHARMACY', 3, 'N', 60, 'S'), ('ST2', 'H1', 'WARD STORE', 0, 'Y', null, 'N');
+insert into pharmacystore values ('ST1', 'H1', 'MAIN PHARMACY', 3, 'N', 60, 'S'), ('ST2', 'H1', 'WARD STORE', 0, 'Y', 30, 'N');
 insert into users values ('U1', 'ANNA STOREKEEPER'), ('U2', 'BEN CLERK');
 insert into usermenu values ('H1', 'U1', 'PS', 'ALLOW_DELETE_QUOTATION'), ('H1', 'U1', 'PS', 'ALLOW_EDIT_QUOTATION'), ('H1', 'U2', 'OP', 'ALLOW_EDIT_QUOTATION');
 insert into finyear values ('2025-26', '2025-04-01', '2026-03-31'), ('2026-27', '2026-04-01', '2027-03-31'), ('2027-28', '2027-04-01', '2028-03-31');
