@@ -119,13 +119,14 @@ Public Class PageClient
         ClickImage(FooterName("ImageButton1"), values.Select(Function(v, i) If(i Mod 2 = 0, FooterName(v), v)).ToArray())
     End Sub
 
-    ''' <summary>An item row as the script computes it: tax on purchase at the tax's percent, no discount.</summary>
+    ''' <summary>An item row as the script computes it: tax on the purchase at its percent, else on the MRP; no discount.</summary>
     Public Sub AddItem(ByVal code As String, ByVal name As String, ByVal qty As Decimal, ByVal rate As Decimal, Optional ByVal taxCode As String = "T1",
-                       Optional ByVal taxPercent As Decimal = 12, Optional ByVal mrp As Decimal = 0)
-        Dim amount As Decimal = qty * rate, tax As Decimal = Math.Round(amount * taxPercent / 100, 2)
+                       Optional ByVal taxPercent As Decimal = 12, Optional ByVal mrp As Decimal = 0, Optional ByVal mrpPercent As Decimal = 0)
+        Dim amount As Decimal = qty * rate
+        Dim tax As Decimal = Math.Round(If(taxPercent > 0, amount * taxPercent, mrp * qty * mrpPercent) / 100, 2)
         AddRow("txtItemName", name, "hidItemName", name, "hidItemCode", code, "hidManufName", "ACME", "hidmanufCode", "M1",
                "txtQuantity", qty.ToString(), "txtRate", rate.ToString(), "txtMRP", mrp.ToString(), "txtTax", "Tax " & taxCode, "hidTaxName", "Tax " & taxCode,
-               "hidTaxid", taxCode, "hidTaxPurPercent", taxPercent.ToString(), "hidTaxMrpPercent", "0", "hidFreeQtyTax", "N", "txtTaxAmount", tax.ToString(),
+               "hidTaxid", taxCode, "hidTaxPurPercent", taxPercent.ToString(), "hidTaxMrpPercent", mrpPercent.ToString(), "hidFreeQtyTax", "N", "txtTaxAmount", tax.ToString(),
                "txtValue", (amount + tax).ToString(), "txtunitrate", Math.Round((amount + tax) / qty, 2).ToString(), "txtStrength", "500MG")
     End Sub
 End Class
@@ -134,10 +135,10 @@ End Class
 Public Module Db
     Public ReadOnly ConnectionString As String = If(Environment.GetEnvironmentVariable("PHARMACY_DB"), "Host=127.0.0.1;Port=5433;Database=pharmacy;Username=pharmacy;Password=pharmacy")
 
-    Public Function Execute(ByVal sql As String) As Object
+    Public Function Execute(ByVal sql As String) As String
         Using connection As New NpgsqlConnection(ConnectionString)
             connection.Open()
-            Return New NpgsqlCommand(sql, connection).ExecuteScalar()
+            Return Convert.ToString(New NpgsqlCommand(sql, connection).ExecuteScalar())
         End Using
     End Function
 
