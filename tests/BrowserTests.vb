@@ -1,0 +1,70 @@
+Imports OpenQA.Selenium
+Imports OpenQA.Selenium.Chrome
+Imports OpenQA.Selenium.Support.UI
+
+''' <summary>Jobs 3, 4 and 13 in a browser: Debian's headless Chromium drives the page and its scripts.</summary>
+Public Class BrowserTests
+    Implements IDisposable
+
+    Private ReadOnly _driver As ChromeDriver
+    Private ReadOnly _wait As WebDriverWait
+
+    Public Sub New()
+        Dim options As New ChromeOptions With {.BinaryLocation = "/usr/bin/chromium"}
+        options.AddArguments("--headless", "--no-sandbox", "--disable-gpu", "--disable-quic", "--no-first-run", "--disable-background-networking",
+                             "--disable-component-update", "--disable-sync", "--window-size=1600,900")
+        _driver = New ChromeDriver(ChromeDriverService.CreateDefaultService("/usr/bin", "chromedriver"), options)
+        _wait = New WebDriverWait(_driver, TimeSpan.FromSeconds(15))
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        _driver.Quit()
+    End Sub
+
+    Private Function Box(ByVal idEnd As String) As IWebElement
+        Return _driver.FindElement(By.CssSelector("input[id$='" & idEnd & "']"))
+    End Function
+
+    ''' <summary>Types into the box and clicks the entry of the list whose pick function names the code.</summary>
+    Private Sub Pick(ByVal idEnd As String, ByVal typed As String, ByVal code As String)
+        Box(idEnd).SendKeys(typed)
+        _wait.Until(Function(d) d.FindElements(By.XPath("//div[@id='divAutoList']//a[contains(@onclick, ""'" & code & "'"")]")).Any(Function(a) a.Displayed)).ToString()
+        _driver.FindElement(By.XPath("//div[@id='divAutoList']//a[contains(@onclick, ""'" & code & "'"")]")).Click()
+    End Sub
+
+    Private Sub Retype(ByVal idEnd As String, ByVal text As String)
+        Box(idEnd).Clear()
+        Box(idEnd).SendKeys(text)
+    End Sub
+
+    Private Function WaitForMessage() As String
+        _wait.Until(Function(d) d.FindElements(By.Id("divShowError")).Any(Function(e) e.Displayed))
+        Return _driver.FindElement(By.Id("divShowError")).Text
+    End Function
+
+    <Fact>
+    Public Sub PickTypeAndAdd_TheEntryRowComputes_AndTheGridShowsTheRowWithTotals()
+        _driver.Navigate().GoToUrl(PageClient.BaseUrl & "/Login.aspx?UserCode=U1&UserName=ANNA&HoCode=H1&StoreCounter=ST1")
+        Pick("txtManufacturer", "acme", "M1")
+        Assert.Equal("M1", _driver.FindElement(By.Id("HidManufacturer")).GetAttribute("value"))
+        Pick("_txtItemName", "para", "I1")
+        Assert.Equal("I1", Box("_hidItemCode").GetAttribute("value"))
+        Assert.Equal("1.50", Box("_txtRate").GetAttribute("value"))
+        Assert.Equal("2.25", Box("_txtMRP").GetAttribute("value"))
+        Pick("_txtTax", "12", "T1")
+        Retype("_txtQuantity", "1x0.5.")
+        Retype("_txtRate", "2")
+        Retype("_txtDiscPercent", "10")
+        Assert.Equal("10.5", Box("_txtQuantity").GetAttribute("value"))
+        Assert.Equal({"2.27", "2.10", "2.02", "21.17"}, {"_txtTaxAmount", "_txtDiscountAmount", "_txtunitrate", "_txtValue"}.Select(Function(id) Box(id).GetAttribute("value")))
+
+        _driver.FindElements(By.CssSelector("input[id$='_ImageButton1']")).Last().Click()
+        _wait.Until(Function(d) d.FindElements(By.CssSelector("input[name$='$hidItemCode']")).Count = 2)
+        Assert.Equal("I1", _driver.FindElements(By.CssSelector("input[name$='$hidItemCode']")).First().GetAttribute("value"))
+        Assert.Equal({"21.00", "2.27", "2.10", "21.17"}, {"txtTotalAmount", "txtTaxAmount", "txtDiscount", "txtNetAmount"}.Select(Function(id) _driver.FindElement(By.Id(id)).Text))
+
+        _driver.FindElements(By.CssSelector("input[id$='_ImageButton1']")).Last().Click()
+        Assert.Equal("Warning: Item Name cannot be blank", WaitForMessage())
+    End Sub
+
+End Class
