@@ -2,7 +2,7 @@ Imports OpenQA.Selenium
 Imports OpenQA.Selenium.Chrome
 Imports OpenQA.Selenium.Support.UI
 
-''' <summary>Jobs 3, 4 and 13 in a browser: Debian's headless Chromium drives the page and its scripts.</summary>
+''' <summary>Jobs 3, 4, 5, 11, 12 and 13 in a browser: Debian's headless Chromium drives the page and its scripts.</summary>
 Public Class BrowserTests
     Implements IDisposable
 
@@ -37,14 +37,17 @@ Public Class BrowserTests
         Box(idEnd).SendKeys(text)
     End Sub
 
-    Private Function WaitForMessage() As String
-        _wait.Until(Function(d) d.FindElements(By.Id("divShowError")).Any(Function(e) e.Displayed))
-        Return _driver.FindElement(By.Id("divShowError")).Text
-    End Function
+    Private Sub SignIn()
+        _driver.Navigate().GoToUrl(PageClient.BaseUrl & "/Login.aspx?UserCode=U1&UserName=ANNA&HoCode=H1&StoreCounter=ST1")
+    End Sub
+
+    Private Sub WaitForMessage(ByVal message As String)
+        _wait.Until(Function(d) d.FindElements(By.Id("divShowError")).Any(Function(e) e.Displayed AndAlso e.Text = message))
+    End Sub
 
     <Fact>
     Public Sub PickTypeAndAdd_TheEntryRowComputes_AndTheGridShowsTheRowWithTotals()
-        _driver.Navigate().GoToUrl(PageClient.BaseUrl & "/Login.aspx?UserCode=U1&UserName=ANNA&HoCode=H1&StoreCounter=ST1")
+        SignIn()
         Pick("txtManufacturer", "acme", "M1")
         Assert.Equal("M1", _driver.FindElement(By.Id("HidManufacturer")).GetAttribute("value"))
         Pick("_txtItemName", "para", "I1")
@@ -54,6 +57,7 @@ Public Class BrowserTests
         Pick("_txtTax", "12", "T1")
         Retype("_txtQuantity", "1x0.5.")
         Retype("_txtRate", "2")
+        Retype("_txtMRP", "3")
         Retype("_txtDiscPercent", "10")
         Assert.Equal("10.5", Box("_txtQuantity").GetAttribute("value"))
         Assert.Equal({"2.27", "2.10", "2.02", "21.17"}, {"_txtTaxAmount", "_txtDiscountAmount", "_txtunitrate", "_txtValue"}.Select(Function(id) Box(id).GetAttribute("value")))
@@ -64,7 +68,32 @@ Public Class BrowserTests
         Assert.Equal({"21.00", "2.27", "2.10", "21.17"}, {"txtTotalAmount", "txtTaxAmount", "txtDiscount", "txtNetAmount"}.Select(Function(id) _driver.FindElement(By.Id(id)).Text))
 
         _driver.FindElements(By.CssSelector("input[id$='_ImageButton1']")).Last().Click()
-        Assert.Equal("Warning: Item Name cannot be blank", WaitForMessage())
+        WaitForMessage("Warning: Item Name cannot be blank")
+
+        Call New Interactions.Actions(_driver).KeyDown(Keys.Alt).SendKeys("s").KeyUp(Keys.Alt).Perform()
+        WaitForMessage("Info: Data saved successfully")
+        Assert.Null(_driver.FindElement(By.Id("BTNprint")).GetAttribute("disabled"))
+    End Sub
+
+    <Fact>
+    Public Sub TaxOnTheMrp_TaxesTheFreeQuantityToo()
+        SignIn()
+        Pick("_txtItemName", "cough", "I3")
+        Pick("_txtTax", "mrp", "T2")
+        Retype("_txtQuantity", "2")
+        Retype("_txtFreeQty", "1")
+        Retype("_txtMRP", "80")
+        Assert.Equal({"12.00", "0.00", "61.00", "122.00"}, {"_txtTaxAmount", "_txtDiscountAmount", "_txtunitrate", "_txtValue"}.Select(Function(id) Box(id).GetAttribute("value")))
+    End Sub
+
+    <Fact>
+    Public Sub ExpiryDate_PickedFromTheCalendar_IsWrittenDdMmYyyy()
+        SignIn()
+        _driver.FindElement(By.Id("txtExpiryDate")).Click()
+        _wait.Until(Function(d) d.FindElement(By.Id("ui-datepicker-div")).Displayed)
+        _driver.FindElement(By.XPath("//div[@id='ui-datepicker-div']//a[text()='20']")).Click()
+        Assert.Equal(New Date(Date.Today.Year, Date.Today.Month, 20).ToString("dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture),
+                     _driver.FindElement(By.Id("txtExpiryDate")).GetAttribute("value"))
     End Sub
 
 End Class
