@@ -1,8 +1,3 @@
-Imports System.Globalization
-Imports System.IO
-Imports System.Web
-Imports System.Web.UI
-
 ''' <summary>The site's shared helpers for its pages.</summary>
 Public Class GenFunction
 
@@ -16,7 +11,7 @@ Public Class GenFunction
         End If
     End Sub
 
-    ''' <summary>Runs the script in the browser once the page, or its UpdatePanel's partial postback, has loaded.</summary>
+    ''' <summary>Runs the script in the browser once the page, or its UpdatePanel's partial postback, has loaded; the page passes the flag True and False alike.</summary>
     Public Sub RunScript(ByVal page As Page, ByVal script As String, ByVal flag As Boolean)
         ScriptManager.RegisterStartupScript(page, page.GetType(), script, script, True)
     End Sub

@@ -1,8 +1,6 @@
 ' Stand-in for the hospital system's sign-in page, which this project does not hold.
 ' It checks nothing: given UserCode, it puts UserCode, UserName, HoCode and StoreCounter from its request into
 ' the session and goes on to ReturnUrl, or to the quotation page; without one it shows a form that asks for them.
-Imports System.Web
-Imports System.Web.UI
 
 Namespace ASP
 

@@ -1,7 +1,3 @@
-Imports OpenQA.Selenium
-Imports OpenQA.Selenium.Chrome
-Imports OpenQA.Selenium.Support.UI
-
 ''' <summary>Jobs 3, 4, 5, 11, 12 and 13 in a browser: Debian's headless Chromium drives the page and its scripts.</summary>
 Public Class BrowserTests
     Implements IDisposable

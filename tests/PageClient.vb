@@ -1,8 +1,3 @@
-Imports System.Net
-Imports System.Net.Http
-Imports System.Text.RegularExpressions
-Imports Npgsql
-
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>A user's browser over HTTP: signs in, opens the page and posts it back with its own fields, as a browser does.</summary>

@@ -1,5 +1,3 @@
-Imports System.Text.RegularExpressions
-
 ''' <summary>Jobs 7 to 10: viewing and searching saved quotations, opening one, New, and Delete.</summary>
 Public Class SearchTests
 

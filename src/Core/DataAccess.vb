@@ -1,6 +1,3 @@
-Imports System.Configuration
-Imports Npgsql
-
 Namespace Cylaza.Sysatro.CAS.Core
 
     ''' <summary>The BLL classes' way to the store's PostgreSQL database (connection string "PharmacyStore" in Web.config).</summary>

@@ -1,6 +1,3 @@
-Imports Cylaza.Sysatro.CAS.Domain
-Imports Npgsql
-
 Namespace Cylaza.Sysatro.CAS.Core
 
     ''' <summary>The pharmacy store's parameters, masters and manufacturer- or supplier-wise quotations.</summary>
