@@ -42,7 +42,7 @@ Public Class BrowserTests
     End Sub
 
     <Fact>
-    Public Sub PickTypeAndAdd_TheEntryRowComputes_AndTheGridShowsTheRowWithTotals()
+    Public Sub PickTypeAndAdd_TheEntryRowComputes_TheGridShowsTheRow_AndTheAltKeysSavePrintAndClose()
         SignIn()
         Pick("txtManufacturer", "acme", "M1")
         Assert.Equal("M1", _driver.FindElement(By.Id("HidManufacturer")).GetAttribute("value"))
@@ -69,6 +69,9 @@ Public Class BrowserTests
         Call New Interactions.Actions(_driver).KeyDown(Keys.Alt).SendKeys("s").KeyUp(Keys.Alt).Perform()
         WaitForMessage("Info: Data saved successfully")
         Assert.Null(_driver.FindElement(By.Id("BTNprint")).GetAttribute("disabled"))
+        _driver.ExecuteScript("window.print = function () { window.printed = true; }; window.close = function () { window.closed2 = true; };")
+        Call New Interactions.Actions(_driver).KeyDown(Keys.Alt).SendKeys("p").SendKeys("c").KeyUp(Keys.Alt).Perform()
+        Assert.Equal(True, _driver.ExecuteScript("return window.printed && window.closed2;"))
     End Sub
 
     <Fact>
