@@ -228,6 +228,11 @@ Partial Class PharmacyStore_QuotationManufAndSupplierWise
     End Sub
     Private Sub FillDefaultValue()
         Try
+            btnSave.Disabled = False
+            BtnCancel.Disabled = False
+            txtExpiryDate.Disabled = False
+            txtManufacturer.Disabled = False
+            txtRepresentative.Disabled = False
             If hidQuSlno.Value.Trim.Length > 0 Then
                 Dim _dtManufAndSupp As New DataTable
                 _dtManufAndSupp = New PharmacyStoreBLL().GetManufAndSupplierWiseQutationMasterData(hidQuSlno.Value.Trim)
@@ -940,6 +945,8 @@ Partial Class PharmacyStore_QuotationManufAndSupplierWise
                 _isSucess = New PharmacyStoreBLL().CancelQuotationManuFacturAndSupplierWise(_SlNo.Trim, txtDeleteReason.Value.Trim, Session("UserCode"), Session("HoCode"))
                 If _isSucess = True Then
                     _genFun.RunScript(Me, "ShowError('Info','Data deleted successfully ');", True)
+                    DivDelete.Visible = False
+                    txtDeleteReason.Value = ""
                     FillDefaultValue()
                 Else
                     DivDelete.Visible = True

@@ -75,7 +75,7 @@ Public Class SearchTests
     End Sub
 
     <Fact>
-    Public Sub ExpiredStartedOrCancelled_WarnsAndDisablesSavePrintAndDelete()
+    Public Sub ExpiredStartedOrCancelled_WarnsAndDisablesSavePrintAndDelete_AndNewEnablesThemAgain()
         SaveThree()
         Db.Execute("update quotationmastsupp set qud_expiry = '2020-01-31' where quc_slno = 1; insert into supplierselection (quc_slno, su_code) values (2, 'S1')")
         Dim cancelling = PageClient.SignIn(query:="?QutSlno=3")
@@ -94,6 +94,13 @@ Public Class SearchTests
         Assert.Matches("Expired\s*</div>\s*<div style='display:none;'>\s*Cancelled", list.Html)
         Search(list, "01/01/2020", "", "B", "")
         Assert.Matches("<div style='display:none;'>\s*Expired\s*</div>\s*<div style='border[^']*'>\s*Cancelled", list.Html)
+
+        Dim expired = PageClient.SignIn(query:="?QutSlno=1")
+        expired.PostBack("btnClear")
+        Assert.False(expired.IsDisabled("btnSave") Or expired.IsDisabled("BtnCancel") Or expired.IsDisabled("txtExpiryDate") Or expired.IsDisabled("txtManufacturer"))
+        expired.AddItem("I1", "PARACETAMOL 500MG TAB", 10, 1.5D)
+        expired.PostBack("btnSave", "txtManufacturer", "Acme Labs", "HidManufacturer", "M1")
+        Assert.Equal({"Info: Data saved successfully"}, expired.Messages())
     End Sub
 
     <Fact>
@@ -123,6 +130,7 @@ Public Class SearchTests
         page.PostBack("BtnCancel")
         page.PostBack("btnDelete", "txtDeleteReason", "Supplier closed")
         Assert.Equal({"Info: Data deleted successfully", "Warning: Quotation already cancelled, cannot edit"}, page.Messages())
+        Assert.False(page.Shows("DivDelete"))
         Assert.Equal("Y|Supplier closed|U1", Db.Execute("select quc_cancel || '|' || quc_cancelreason || '|' || quc_canceluser from quotationmastsupp where quc_slno = 2"))
 
         Dim fresh = PageClient.SignIn()
