@@ -95,4 +95,20 @@ Public Class BrowserTests
                      _driver.FindElement(By.Id("txtExpiryDate")).GetAttribute("value"))
     End Sub
 
+    <Fact>
+    Public Sub Delete_ShowsBothMessagesOfItsResponse_AndTheNextActionShowsOnlyItsOwn()
+        ClearQuotations()
+        Dim saving = PageClient.SignIn()
+        saving.AddItem("I1", "PARACETAMOL 500MG TAB", 10, 1.5D)
+        saving.PostBack("btnSave", "txtManufacturer", "Acme Labs", "HidManufacturer", "M1")
+        _driver.Navigate().GoToUrl(PageClient.BaseUrl & "/Login.aspx?UserCode=U1&UserName=ANNA&HoCode=H1&StoreCounter=ST1&ReturnUrl=" & Uri.EscapeDataString(PageClient.PagePath & "?QutSlno=1"))
+        _driver.FindElement(By.Id("BtnCancel")).Click()
+        _wait.Until(Function(d) d.FindElements(By.Id("txtDeleteReason")).Any(Function(e) e.Displayed)).ToString()
+        _driver.FindElement(By.Id("txtDeleteReason")).SendKeys("Supplier closed")
+        _driver.FindElement(By.Id("btnDelete")).Click()
+        WaitForMessage("Info: Data deleted successfully" & vbLf & "Warning: Quotation already cancelled, cannot edit")
+        _driver.FindElements(By.CssSelector("input[id$='_ImageButton1']")).Last().Click()
+        WaitForMessage("Warning: Item Name cannot be blank")
+    End Sub
+
 End Class
