@@ -98,9 +98,7 @@ Public Class BrowserTests
     <Fact>
     Public Sub Delete_ShowsBothMessagesOfItsResponse_AndTheNextActionShowsOnlyItsOwn()
         ClearQuotations()
-        Dim saving = PageClient.SignIn()
-        saving.AddItem("I1", "PARACETAMOL 500MG TAB", 10, 1.5D)
-        saving.PostBack("btnSave", "txtManufacturer", "Acme Labs", "HidManufacturer", "M1")
+        SaveTests.NewManufacturerQuotation()
         _driver.Navigate().GoToUrl(PageClient.BaseUrl & "/Login.aspx?UserCode=U1&UserName=ANNA&HoCode=H1&StoreCounter=ST1&ReturnUrl=" & Uri.EscapeDataString(PageClient.PagePath & "?QutSlno=1"))
         _driver.FindElement(By.Id("BtnCancel")).Click()
         _wait.Until(Function(d) d.FindElements(By.Id("txtDeleteReason")).Any(Function(e) e.Displayed)).ToString()

@@ -1,7 +1,7 @@
 ''' <summary>Jobs 5 and 6: saving a new quotation, and editing a saved one with a reason.</summary>
 Public Class SaveTests
 
-    Private Shared Function NewManufacturerQuotation() As PageClient
+    Friend Shared Function NewManufacturerQuotation() As PageClient
         Dim page = PageClient.SignIn()
         page.AddItem("I1", "PARACETAMOL 500MG TAB", 10, 1.5D)
         page.AddItem("I2", "AMOXICILLIN 250MG CAP", 4, 5)
