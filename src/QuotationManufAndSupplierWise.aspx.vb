@@ -239,6 +239,7 @@ Partial Class PharmacyStore_QuotationManufAndSupplierWise
                 If _dtManufAndSupp.Rows.Count > 0 Then
                     If Not IsDBNull(_dtManufAndSupp.Rows(0).Item("SU_CODE")) Then
                         RadSupplierWise.Checked = True
+                        RadManufWise.Checked = False
                         labManufSupplier.Text = "Supplier"
                         txtManufacturer.Visible = False
                         txtSupplier.Visible = True
@@ -250,6 +251,7 @@ Partial Class PharmacyStore_QuotationManufAndSupplierWise
                         hidSupplier.Value = _dtManufAndSupp.Rows(0).Item("SU_CODE")
                     Else
                         RadManufWise.Checked = True
+                        RadSupplierWise.Checked = False
                         labManufSupplier.Text = "Manufacturer"
                         txtManufacturer.Visible = True
                         txtSupplier.Visible = False
@@ -316,6 +318,7 @@ Partial Class PharmacyStore_QuotationManufAndSupplierWise
                 txtQuotationNo.Value = strQuotationNo.Trim
 
                 RadManufWise.Checked = True
+                RadSupplierWise.Checked = False
                 labManufSupplier.Text = "Manufacturer"
                 txtManufacturer.Visible = True
                 txtSupplier.Visible = False

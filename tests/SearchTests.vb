@@ -104,7 +104,7 @@ Public Class SearchTests
     End Sub
 
     <Fact>
-    Public Sub New_GivesAFreshQuotationWithTheNextNumber()
+    Public Sub New_AfterASupplierWiseQuotation_GivesAFreshManufacturerWiseOneWithTheNextNumber()
         SaveThree()
         Dim page = PageClient.SignIn(query:="?QutSlno=2")
         page.PostBack("btnClear")
@@ -115,6 +115,9 @@ Public Class SearchTests
         Assert.Empty(page.Rows("hidItemCode"))
         Assert.Equal("0.00", page.Value("txtNetAmount"))
         Assert.True(page.IsDisabled("BTNprint"))
+        page.AddItem("I1", "PARACETAMOL 500MG TAB", 10, 1.5D)
+        page.PostBack("btnSave", "txtManufacturer", "Acme Labs", "HidManufacturer", "M1")
+        Assert.Equal({"Info: Data saved successfully"}, page.Messages())
     End Sub
 
     <Fact>
