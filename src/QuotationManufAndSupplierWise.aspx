@@ -439,7 +439,7 @@
                                             <%#New GenFunction().GetDateString(Eval("QUD_DATE"),"dd/MM/yyyy")%>
                                         </td>
                                         <td <%#IIf(Not IsDBNull(Eval("SUC_NAME")),"style='width: 10%;'","style='width: 10%;color: #1F30E4;'")%>>
-                                            <%#IIf(Not IsDBNull(Eval("SUC_NAME")),Eval("SUC_NAME"),Eval("MFC_DESC"))%>
+                                            <%#: IIf(Not IsDBNull(Eval("SUC_NAME")),Eval("SUC_NAME"),Eval("MFC_DESC"))%>
                                         </td>
                                         <td style="width: 10%;">
                                             <%#IIf(Not IsDBNull(Eval("QUC_DESC")),Eval("QUC_DESC"),"")%>

@@ -113,7 +113,7 @@ Partial Class PharmacyStore_QuotationManufAndSupplierWise
                         strHTML.AppendLine("<Ul style='white-space: nowrap;'>")
 
                         For Each _Dr As DataRow In _dt.Rows
-                            strHTML.AppendLine("<li><a href='javascript:void(0)' onclick=""javascript:InsertSupplier('" + StrConv(_Dr.Item("SUC_NAME"), VbStrConv.ProperCase) + "','" & _Dr.Item("SU_CODE") & "');"">" + HighlightFilter(StrConv(_Dr.Item("SUC_NAME"), VbStrConv.ProperCase), paramData("sFilter")) + "</a></li>")
+                            strHTML.AppendLine("<li><a href='javascript:void(0)' onclick=""javascript:InsertSupplier('" + HttpUtility.HtmlAttributeEncode(HttpUtility.JavaScriptStringEncode(StrConv(_Dr.Item("SUC_NAME"), VbStrConv.ProperCase))) + "','" & _Dr.Item("SU_CODE") & "');"">" + HighlightFilter(StrConv(_Dr.Item("SUC_NAME"), VbStrConv.ProperCase), paramData("sFilter")) + "</a></li>")
                         Next
                         strHTML.AppendLine("</Ul>")
                     Else
@@ -128,7 +128,7 @@ Partial Class PharmacyStore_QuotationManufAndSupplierWise
                         strHTML.AppendLine("<Ul style='white-space: nowrap;'>")
 
                         For Each _Dr As DataRow In _dt.Rows
-                            strHTML.AppendLine("<li><a href='javascript:void(0)' onclick=""javascript:InsertManufacturer('" + StrConv(_Dr.Item("MFC_DESC"), VbStrConv.ProperCase) + "','" & _Dr.Item("MF_CODE") & "');"">" + HighlightFilter(StrConv(_Dr.Item("MFC_DESC"), VbStrConv.ProperCase), paramData("sFilter")) + "</a></li>")
+                            strHTML.AppendLine("<li><a href='javascript:void(0)' onclick=""javascript:InsertManufacturer('" + HttpUtility.HtmlAttributeEncode(HttpUtility.JavaScriptStringEncode(StrConv(_Dr.Item("MFC_DESC"), VbStrConv.ProperCase))) + "','" & _Dr.Item("MF_CODE") & "');"">" + HighlightFilter(StrConv(_Dr.Item("MFC_DESC"), VbStrConv.ProperCase), paramData("sFilter")) + "</a></li>")
                         Next
                         strHTML.AppendLine("</Ul>")
                     Else
@@ -152,7 +152,7 @@ Partial Class PharmacyStore_QuotationManufAndSupplierWise
                     End If
                     For Each _Dr As DataRow In _dt.Rows
 
-                        strHTML.AppendLine("<li><a style=""width:60%; float:left"" href='javascript:void(0)' onclick=""javascript:SelectMedicine('" & _Dr.Item("ITC_DESC").ToString().Replace("'", "\'") & "','" & HttpContext.Current.Server.UrlEncode(_Dr.Item("IT_CODE")) & "', '" & _Dr.Item("ITC_ALIAS") & "', '" & _Dr.Item("MCC_ALIAS") & "','" & HttpContext.Current.Server.UrlEncode(_Dr.Item("MC_CODE")) & "','" & _Dr.Item("ITN_QOH") & "','" & _Dr.Item("itc_purtype") & "','" & _Dr.Item("itn_lprate") & "','" & _Dr.Item("ITN_ORIGINALMRP") & "','" & _Dr.Item("UNC_ALIAS") & "','" & _Dr.Item("UN_CODE") & "','" & _Dr.Item("MFC_DESC") & "' ,'" & _Dr.Item("itc_fretype") & "','" & _Dr.Item("MCC_STOCKABLE") & "','" & _Dr.Item("MCC_BATCHRQD") & "','" & _Dr.Item("ITC_MRPTYPE") & "','" & _Dr.Item("ITC_PURTYPE") & "','" & _Dr.Item("ITC_FRETYPE") & "','" & _Dr.Item("ITN_MRP") & "','" & _Dr.Item("ITN_LPRATE") & "','" & _Dr.Item("MFC_ALIAS") & "','" & _Dr.Item("MF_CODE") & "','" & _Dr.Item("ITC_STRENGTH") & "' );"">" + HighlightFilter(_Dr.Item("ITC_DESC").ToString(), paramData("sFilter")) + "</a><i>" & _Dr.Item("MCC_ALIAS").ToString() & "</i> <i style=""padding-left:10px; float:right""> " & _Dr.Item("ITN_QOH").ToString() & "</i><div class=""Clear""></div> </li>")
+                        strHTML.AppendLine("<li><a style=""width:60%; float:left"" href='javascript:void(0)' onclick=""javascript:SelectMedicine('" & _Dr.Item("ITC_DESC").ToString().Replace("'", "\'") & "','" & HttpContext.Current.Server.UrlEncode(_Dr.Item("IT_CODE")) & "', '" & _Dr.Item("ITC_ALIAS") & "', '" & _Dr.Item("MCC_ALIAS") & "','" & HttpContext.Current.Server.UrlEncode(_Dr.Item("MC_CODE")) & "','" & _Dr.Item("ITN_QOH") & "','" & _Dr.Item("itc_purtype") & "','" & _Dr.Item("itn_lprate") & "','" & _Dr.Item("ITN_ORIGINALMRP") & "','" & _Dr.Item("UNC_ALIAS") & "','" & _Dr.Item("UN_CODE") & "','" & HttpUtility.HtmlAttributeEncode(HttpUtility.JavaScriptStringEncode(_Dr.Item("MFC_DESC"))) & "' ,'" & _Dr.Item("itc_fretype") & "','" & _Dr.Item("MCC_STOCKABLE") & "','" & _Dr.Item("MCC_BATCHRQD") & "','" & _Dr.Item("ITC_MRPTYPE") & "','" & _Dr.Item("ITC_PURTYPE") & "','" & _Dr.Item("ITC_FRETYPE") & "','" & _Dr.Item("ITN_MRP") & "','" & _Dr.Item("ITN_LPRATE") & "','" & _Dr.Item("MFC_ALIAS") & "','" & _Dr.Item("MF_CODE") & "','" & _Dr.Item("ITC_STRENGTH") & "' );"">" + HighlightFilter(_Dr.Item("ITC_DESC").ToString(), paramData("sFilter")) + "</a><i>" & _Dr.Item("MCC_ALIAS").ToString() & "</i> <i style=""padding-left:10px; float:right""> " & _Dr.Item("ITN_QOH").ToString() & "</i><div class=""Clear""></div> </li>")
 
                     Next
                     If _dt.Rows.Count > 0 Then
@@ -171,7 +171,7 @@ Partial Class PharmacyStore_QuotationManufAndSupplierWise
                     End If
                     For Each _Dr As DataRow In _dt.Rows
 
-                        strHTML.AppendLine("<li><a style=""width:60%; float:left"" href='javascript:void(0)' onclick=""javascript:SelectMedicineCode('" & _Dr.Item("ITC_DESC").ToString().Replace("'", "\'") & "','" & HttpContext.Current.Server.UrlEncode(_Dr.Item("IT_CODE")) & "', '" & _Dr.Item("ITC_ALIAS") & "', '" & _Dr.Item("MCC_ALIAS") & "','" & HttpContext.Current.Server.UrlEncode(_Dr.Item("MC_CODE")) & "','" & _Dr.Item("ITN_QOH") & "','" & _Dr.Item("itc_purtype") & "','" & _Dr.Item("itn_lprate") & "','" & _Dr.Item("ITN_ORIGINALMRP") & "','" & _Dr.Item("UNC_ALIAS") & "','" & _Dr.Item("UN_CODE") & "','" & _Dr.Item("MFC_DESC") & "' ,'" & _Dr.Item("itc_fretype") & "','" & _Dr.Item("MCC_STOCKABLE") & "','" & _Dr.Item("MCC_BATCHRQD") & "','" & _Dr.Item("ITC_MRPTYPE") & "','" & _Dr.Item("ITC_PURTYPE") & "','" & _Dr.Item("ITC_FRETYPE") & "','" & _Dr.Item("ITN_MRP") & "','" & _Dr.Item("ITN_LPRATE") & "' );"">" + HighlightFilter(_Dr.Item("ITC_ALIAS").ToString(), paramData("sFilter")) + "</a><i>" & _Dr.Item("MCC_ALIAS").ToString() & "</i> <i style=""padding-left:10px; float:right""> " & _Dr.Item("ITN_QOH").ToString() & "</i><div class=""Clear""></div> </li>")
+                        strHTML.AppendLine("<li><a style=""width:60%; float:left"" href='javascript:void(0)' onclick=""javascript:SelectMedicineCode('" & _Dr.Item("ITC_DESC").ToString().Replace("'", "\'") & "','" & HttpContext.Current.Server.UrlEncode(_Dr.Item("IT_CODE")) & "', '" & _Dr.Item("ITC_ALIAS") & "', '" & _Dr.Item("MCC_ALIAS") & "','" & HttpContext.Current.Server.UrlEncode(_Dr.Item("MC_CODE")) & "','" & _Dr.Item("ITN_QOH") & "','" & _Dr.Item("itc_purtype") & "','" & _Dr.Item("itn_lprate") & "','" & _Dr.Item("ITN_ORIGINALMRP") & "','" & _Dr.Item("UNC_ALIAS") & "','" & _Dr.Item("UN_CODE") & "','" & HttpUtility.HtmlAttributeEncode(HttpUtility.JavaScriptStringEncode(_Dr.Item("MFC_DESC"))) & "' ,'" & _Dr.Item("itc_fretype") & "','" & _Dr.Item("MCC_STOCKABLE") & "','" & _Dr.Item("MCC_BATCHRQD") & "','" & _Dr.Item("ITC_MRPTYPE") & "','" & _Dr.Item("ITC_PURTYPE") & "','" & _Dr.Item("ITC_FRETYPE") & "','" & _Dr.Item("ITN_MRP") & "','" & _Dr.Item("ITN_LPRATE") & "' );"">" + HighlightFilter(_Dr.Item("ITC_ALIAS").ToString(), paramData("sFilter")) + "</a><i>" & _Dr.Item("MCC_ALIAS").ToString() & "</i> <i style=""padding-left:10px; float:right""> " & _Dr.Item("ITN_QOH").ToString() & "</i><div class=""Clear""></div> </li>")
 
                     Next
                     If _dt.Rows.Count > 0 Then
@@ -203,7 +203,7 @@ Partial Class PharmacyStore_QuotationManufAndSupplierWise
     End Function
 
     Private Shared Function HighlightFilter(ByVal text As String, ByVal filter As String) As String
-        Return System.Text.RegularExpressions.Regex.Replace(text, System.Text.RegularExpressions.Regex.Escape(filter), "<span style='color:red'>" + HttpUtility.HtmlEncode(filter).Replace("$", "$$") + "</span>", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+        Return System.Text.RegularExpressions.Regex.Replace(text, "(" + System.Text.RegularExpressions.Regex.Escape(filter) + ")|[<>&""']", Function(m) If(m.Groups(1).Success, "<span style='color:red'>" + HttpUtility.HtmlEncode(filter) + "</span>", HttpUtility.HtmlEncode(m.Value)), System.Text.RegularExpressions.RegexOptions.IgnoreCase)
     End Function
 
     Protected Sub RadManufWise_CheckedChanged(sender As Object, e As EventArgs) Handles RadManufWise.CheckedChanged, RadSupplierWise.CheckedChanged

@@ -75,6 +75,27 @@ Public Class BrowserTests
     End Sub
 
     <Fact>
+    Public Sub NamesWithAnApostrophe_ArePickedFromTheLookUps()
+        Execute("insert into medmanuf values ('M9', 'D''SOUZA & SONS', 'DSZ'); insert into supplier values ('S9', 'O''NEIL PHARMA');" &
+                "insert into supplierstore values ('S9', 'ST1'); insert into meddesc values ('I9', 'ZINC 20MG TAB', 'ZN20', '20MG', 'P', 'F', 'M', 'C1', 'N1', 'M9');" &
+                "insert into itemstore values ('I9', 'ST1', 10, 1, 2, 2)")
+        Try
+            SignIn()
+            Pick("txtManufacturer", "souza", "M9")
+            Assert.Equal("D'souza & Sons", _driver.FindElement(By.Id("txtManufacturer")).GetAttribute("value"))
+            Pick("_txtItemName", "zinc", "I9")
+            Assert.Equal("I9", Box("_hidItemCode").GetAttribute("value"))
+            _driver.FindElement(By.Id("RadSupplierWise")).Click()
+            _wait.Until(Function(d) d.FindElements(By.Id("txtSupplier")).Any(Function(e) e.Displayed)).ToString()
+            Pick("txtSupplier", "neil", "S9")
+            Assert.Equal("O'neil Pharma", _driver.FindElement(By.Id("txtSupplier")).GetAttribute("value"))
+        Finally
+            Execute("delete from itemstore where it_code = 'I9'; delete from meddesc where it_code = 'I9'; delete from supplierstore where su_code = 'S9';" &
+                    "delete from supplier where su_code = 'S9'; delete from medmanuf where mf_code = 'M9'")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub TaxOnTheMrp_TaxesTheFreeQuantityToo()
         SignIn()
         Pick("_txtItemName", "cough", "I3")

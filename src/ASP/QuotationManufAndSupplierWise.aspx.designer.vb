@@ -622,7 +622,7 @@ Namespace ASP
             literal.SetDataBoundString(1, Convert.ToString(Eval("QU_NO"), CultureInfo.CurrentCulture))
             literal.SetDataBoundString(2, Convert.ToString(New GenFunction().GetDateString(CDate(Eval("QUD_DATE")), "dd/MM/yyyy"), CultureInfo.CurrentCulture))
             literal.SetDataBoundString(3, Convert.ToString(IIf(Not IsDBNull(Eval("SUC_NAME")), "style='width: 10%;'", "style='width: 10%;color: #1F30E4;'"), CultureInfo.CurrentCulture))
-            literal.SetDataBoundString(4, Convert.ToString(IIf(Not IsDBNull(Eval("SUC_NAME")), Eval("SUC_NAME"), Eval("MFC_DESC")), CultureInfo.CurrentCulture))
+            literal.SetDataBoundString(4, HttpUtility.HtmlEncode(Convert.ToString(IIf(Not IsDBNull(Eval("SUC_NAME")), Eval("SUC_NAME"), Eval("MFC_DESC")), CultureInfo.CurrentCulture)))
             literal.SetDataBoundString(5, Convert.ToString(IIf(Not IsDBNull(Eval("QUC_DESC")), Eval("QUC_DESC"), ""), CultureInfo.CurrentCulture))
             literal.SetDataBoundString(6, Convert.ToString(Eval("USC_NAME"), CultureInfo.CurrentCulture))
             literal.SetDataBoundString(7, Convert.ToString(IIf(Eval("Expiry") = "Y", BadgeStyle, HiddenBadgeStyle), CultureInfo.CurrentCulture))
