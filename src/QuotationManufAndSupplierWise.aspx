@@ -234,6 +234,9 @@
                                 </td>
                                 <td>
                                     <span id="SpnPurchaseDays" runat="server"></span>&nbsp;Days&nbsp;Purchased&nbsp;and&nbsp;Issued&nbsp;Quantity
+                                </td>
+                            </tr>
+                        </table>
                         </div>
                     </div>
                     <div class="DivContent">
@@ -241,6 +244,11 @@
                         <input type="hidden" id="hdnMode" runat="server" />
                         <asp:Repeater ID="RptQuotationItems" runat="server">
                         <HeaderTemplate>
+                        <table style="width: 100%;">
+                            <thead>
+                                <tr><th>#</th><th>Item</th><th>Manuf</th><th>Qty</th><th>Free Qty</th><th>Rate</th><th>MRP</th><th>Tax</th><th>Tax Amt</th><th>Disc %</th><th>Disc Amt</th><th>Unit Rate</th><th>Value</th><th>Strength</th><th></th><th></th></tr>
+                            </thead>
+                            <tbody>
                         </HeaderTemplate>
                         <ItemTemplate>
 
@@ -426,6 +434,11 @@
                     <div style="">
                         <asp:Repeater ID="RptSearch" runat="server">
                         <HeaderTemplate>
+                        <table style="width: 100%;">
+                            <thead>
+                                <tr><th>#</th><th>Quotation #</th><th>Date</th><th>Supplier/Manufacturer</th><th>Representative</th><th>User</th><th>Status</th><th></th></tr>
+                            </thead>
+                            <tbody>
                         </HeaderTemplate>
                         <ItemTemplate>
                                     <tr id="lstrow">

@@ -95,6 +95,22 @@ Public Class BrowserTests
         End Try
     End Sub
 
+    ''' <summary>The cell count of each row of the table that holds the element, or Nothing when no table holds it.</summary>
+    Private Function RowCells(ByVal css As String) As Object
+        Return _driver.ExecuteScript("var t = document.querySelector(arguments[0]).closest('table'); return t && Array.from(t.rows, function (r) { return r.cells.length; });", css)
+    End Function
+
+    <Fact>
+    Public Sub TheItemGridAndTheSearchList_AreTablesWithAHeaderRow()
+        ClearQuotations()
+        SaveTests.NewManufacturerQuotation()
+        _driver.Navigate().GoToUrl(PageClient.BaseUrl & "/Login.aspx?UserCode=U1&UserName=ANNA&HoCode=H1&StoreCounter=ST1&ReturnUrl=" & Uri.EscapeDataString(PageClient.PagePath & "?QutSlno=1"))
+        Assert.Equal({16L, 16L, 16L, 16L}, RowCells("input[id$='_txtQuantity']"))
+        _driver.FindElement(By.Id("BtnView")).Click()
+        _wait.Until(Function(d) d.FindElements(By.CssSelector("input[name$='$hidCanceled']")).Any()).ToString()
+        Assert.Equal({8L, 8L}, RowCells("input[name$='$hidCanceled']"))
+    End Sub
+
     <Fact>
     Public Sub TaxOnTheMrp_TaxesTheFreeQuantityToo()
         SignIn()

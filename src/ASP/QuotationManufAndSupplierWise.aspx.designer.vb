@@ -425,7 +425,7 @@ Namespace ASP
                 txtDiscount,
                 FieldNext,
                 SpnPurchaseDays,
-                "&nbsp;Days&nbsp;Purchased&nbsp;and&nbsp;Issued&nbsp;Quantity" & vbCrLf & "                        </div>" & vbCrLf & "                    </div>" & vbCrLf & "                    <div class=""DivContent"">" & vbCrLf & "                        ",
+                "&nbsp;Days&nbsp;Purchased&nbsp;and&nbsp;Issued&nbsp;Quantity" & vbCrLf & "                                </td>" & vbCrLf & "                            </tr>" & vbCrLf & "                        </table>" & vbCrLf & "                        </div>" & vbCrLf & "                    </div>" & vbCrLf & "                    <div class=""DivContent"">" & vbCrLf & "                        ",
                 hidTaxBasedOn,
                 vbCrLf & "                        ",
                 hdnMode,
@@ -436,7 +436,7 @@ Namespace ASP
         End Function
 
         Private Sub BuildQuotationItemsHeader(ByVal container As Control)
-            AddParsed(container, vbCrLf & "                        ")
+            AddParsed(container, vbCrLf & "                        <table style=""width: 100%;"">" & vbCrLf & "                            <thead>" & vbCrLf & "                                <tr><th>#</th><th>Item</th><th>Manuf</th><th>Qty</th><th>Free Qty</th><th>Rate</th><th>MRP</th><th>Tax</th><th>Tax Amt</th><th>Disc %</th><th>Disc Amt</th><th>Unit Rate</th><th>Value</th><th>Strength</th><th></th><th></th></tr>" & vbCrLf & "                            </thead>" & vbCrLf & "                            <tbody>" & vbCrLf & "                        ")
         End Sub
 
         Private Function BuildDeleteRowButton() As ImageButton
@@ -596,7 +596,7 @@ Namespace ASP
         End Function
 
         Private Sub BuildSearchHeader(ByVal container As Control)
-            AddParsed(container, vbCrLf & "                        ")
+            AddParsed(container, vbCrLf & "                        <table style=""width: 100%;"">" & vbCrLf & "                            <thead>" & vbCrLf & "                                <tr><th>#</th><th>Quotation #</th><th>Date</th><th>Supplier/Manufacturer</th><th>Representative</th><th>User</th><th>Status</th><th></th></tr>" & vbCrLf & "                            </thead>" & vbCrLf & "                            <tbody>" & vbCrLf & "                        ")
         End Sub
 
         Private Function BuildSearchRowLiteral() As DataBoundLiteralControl
