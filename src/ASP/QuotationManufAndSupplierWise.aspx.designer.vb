@@ -171,6 +171,10 @@ Namespace ASP
             Return vbCrLf & "                                    </td>" & vbCrLf & "                                    <td style=""" & style & """>" & FooterBreak
         End Function
 
+        Private Shared Function GridHeader(ByVal headings As String) As String
+            Return vbCrLf & "                        <table style=""width: 100%;"">" & vbCrLf & "                            <thead>" & vbCrLf & "                                <tr>" & headings & "</tr>" & vbCrLf & "                            </thead>" & vbCrLf & "                            <tbody>" & vbCrLf & "                        "
+        End Function
+
         Private Shared Function FieldCell(ByVal caption As String) As String
             Return vbCrLf & "                                </td>" & vbCrLf & "                                <td>" & caption & vbCrLf & "                                </td>" & vbCrLf & "                                <td>" & FieldBreak
         End Function
@@ -436,7 +440,7 @@ Namespace ASP
         End Function
 
         Private Sub BuildQuotationItemsHeader(ByVal container As Control)
-            AddParsed(container, vbCrLf & "                        <table style=""width: 100%;"">" & vbCrLf & "                            <thead>" & vbCrLf & "                                <tr><th>#</th><th>Item</th><th>Manuf</th><th>Qty</th><th>Free Qty</th><th>Rate</th><th>MRP</th><th>Tax</th><th>Tax Amt</th><th>Disc %</th><th>Disc Amt</th><th>Unit Rate</th><th>Value</th><th>Strength</th><th></th><th></th></tr>" & vbCrLf & "                            </thead>" & vbCrLf & "                            <tbody>" & vbCrLf & "                        ")
+            AddParsed(container, GridHeader("<th>#</th><th>Item</th><th>Manuf</th><th>Qty</th><th>Free Qty</th><th>Rate</th><th>MRP</th><th>Tax</th><th>Tax Amt</th><th>Disc %</th><th>Disc Amt</th><th>Unit Rate</th><th>Value</th><th>Strength</th><th></th><th></th>"))
         End Sub
 
         Private Function BuildDeleteRowButton() As ImageButton
@@ -596,7 +600,7 @@ Namespace ASP
         End Function
 
         Private Sub BuildSearchHeader(ByVal container As Control)
-            AddParsed(container, vbCrLf & "                        <table style=""width: 100%;"">" & vbCrLf & "                            <thead>" & vbCrLf & "                                <tr><th>#</th><th>Quotation #</th><th>Date</th><th>Supplier/Manufacturer</th><th>Representative</th><th>User</th><th>Status</th><th></th></tr>" & vbCrLf & "                            </thead>" & vbCrLf & "                            <tbody>" & vbCrLf & "                        ")
+            AddParsed(container, GridHeader("<th>#</th><th>Quotation #</th><th>Date</th><th>Supplier/Manufacturer</th><th>Representative</th><th>User</th><th>Status</th><th></th>"))
         End Sub
 
         Private Function BuildSearchRowLiteral() As DataBoundLiteralControl
