@@ -37,6 +37,13 @@ Public Class BrowserTests
         _driver.Navigate().GoToUrl(PageClient.BaseUrl & "/Login.aspx?UserCode=U1&UserName=ANNA&HoCode=H1&StoreCounter=ST1")
     End Sub
 
+    ''' <summary>Signs in and opens quotation 1, saved over HTTP by SaveTests as the only quotation.</summary>
+    Private Sub OpenANewlySavedQuotation()
+        ClearQuotations()
+        SaveTests.NewManufacturerQuotation()
+        _driver.Navigate().GoToUrl(PageClient.BaseUrl & "/Login.aspx?UserCode=U1&UserName=ANNA&HoCode=H1&StoreCounter=ST1&ReturnUrl=" & Uri.EscapeDataString(PageClient.PagePath & "?QutSlno=1"))
+    End Sub
+
     Private Sub WaitForMessage(ByVal message As String)
         _wait.Until(Function(d) d.FindElements(By.Id("divShowError")).Any(Function(e) e.Displayed AndAlso e.Text = message))
     End Sub
@@ -102,9 +109,7 @@ Public Class BrowserTests
 
     <Fact>
     Public Sub TheItemGridAndTheSearchList_AreTablesWithAHeaderRow()
-        ClearQuotations()
-        SaveTests.NewManufacturerQuotation()
-        _driver.Navigate().GoToUrl(PageClient.BaseUrl & "/Login.aspx?UserCode=U1&UserName=ANNA&HoCode=H1&StoreCounter=ST1&ReturnUrl=" & Uri.EscapeDataString(PageClient.PagePath & "?QutSlno=1"))
+        OpenANewlySavedQuotation()
         Assert.Equal({16L, 16L, 16L, 16L}, RowCells("input[id$='_txtQuantity']"))
         _driver.FindElement(By.Id("BtnView")).Click()
         _wait.Until(Function(d) d.FindElements(By.CssSelector("input[name$='$hidCanceled']")).Any()).ToString()
@@ -134,9 +139,7 @@ Public Class BrowserTests
 
     <Fact>
     Public Sub Delete_ShowsBothMessagesOfItsResponse_AndTheNextActionShowsOnlyItsOwn()
-        ClearQuotations()
-        SaveTests.NewManufacturerQuotation()
-        _driver.Navigate().GoToUrl(PageClient.BaseUrl & "/Login.aspx?UserCode=U1&UserName=ANNA&HoCode=H1&StoreCounter=ST1&ReturnUrl=" & Uri.EscapeDataString(PageClient.PagePath & "?QutSlno=1"))
+        OpenANewlySavedQuotation()
         _driver.FindElement(By.Id("BtnCancel")).Click()
         _wait.Until(Function(d) d.FindElements(By.Id("txtDeleteReason")).Any(Function(e) e.Displayed)).ToString()
         _driver.FindElement(By.Id("txtDeleteReason")).SendKeys("Supplier closed")
