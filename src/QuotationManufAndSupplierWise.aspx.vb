@@ -20,7 +20,7 @@ Partial Class PharmacyStore_QuotationManufAndSupplierWise
                 hidQuSlno.Value = Request("QutSlno")
             End If
             Dim _StoreBLL As New PharmacyStoreBLL()
-            Dim _StorePar As StoreParameterDto = _StoreBLL.LoadCommonParameters(Session("StoreCounter"), [Session]("HoCode"))
+            Dim _StorePar As StoreParameterDto = _StoreBLL.LoadCommonParameters(Session("StoreCounter"), Session("HoCode"))
 
             If CInt(Val(_StorePar.HON_INVENTORYDECIMAL)) > 0 Then
                 HidRateRound.Value = CInt(Val(_StorePar.HON_INVENTORYDECIMAL))
@@ -75,7 +75,7 @@ Partial Class PharmacyStore_QuotationManufAndSupplierWise
     Private Sub LoadRights()
         Dim _MenuBLL As New MenuBLL
         Dim _dtMenu As New DataTable
-        _dtMenu = _MenuBLL.GetUserMenuData([Session]("HoCode"), [Session]("UserCode"), [Session]("UserName"), "PS", "S", "")
+        _dtMenu = _MenuBLL.GetUserMenuData(Session("HoCode"), Session("UserCode"), Session("UserName"), "PS", "S", "")
         ViewState("Rights") = _dtMenu
         If DirectCast(ViewState("Rights"), DataTable).Select("CMENU_UNIQUEID='ALLOW_DELETE_QUOTATION'").Count > 0 Then
             BtnCancel.Visible = True
