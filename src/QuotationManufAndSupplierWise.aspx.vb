@@ -203,7 +203,7 @@ Partial Class PharmacyStore_QuotationManufAndSupplierWise
     End Function
 
     Private Shared Function HighlightFilter(ByVal text As String, ByVal filter As String) As String
-        Return System.Text.RegularExpressions.Regex.Replace(text, "(" + System.Text.RegularExpressions.Regex.Escape(filter) + ")|[<>&""']", Function(m) If(m.Groups(1).Success, "<span style='color:red'>" + HttpUtility.HtmlEncode(filter) + "</span>", HttpUtility.HtmlEncode(m.Value)), System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+        Return Regex.Replace(text, "(" + Regex.Escape(filter) + ")|[<>&""']", Function(m) If(m.Groups(1).Success, "<span style='color:red'>" + HttpUtility.HtmlEncode(filter) + "</span>", HttpUtility.HtmlEncode(m.Value)), RegexOptions.IgnoreCase)
     End Function
 
     Protected Sub RadManufWise_CheckedChanged(sender As Object, e As EventArgs) Handles RadManufWise.CheckedChanged, RadSupplierWise.CheckedChanged
