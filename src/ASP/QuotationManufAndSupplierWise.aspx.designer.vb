@@ -624,7 +624,7 @@ Namespace ASP
             Dim literal As DataBoundLiteralControl = CType(sender, DataBoundLiteralControl)
             literal.SetDataBoundString(0, Convert.ToString(Eval("Slno"), CultureInfo.CurrentCulture))
             literal.SetDataBoundString(1, Convert.ToString(Eval("QU_NO"), CultureInfo.CurrentCulture))
-            literal.SetDataBoundString(2, Convert.ToString(New GenFunction().GetDateString(CDate(Eval("QUD_DATE")), "dd/MM/yyyy"), CultureInfo.CurrentCulture))
+            literal.SetDataBoundString(2, New GenFunction().GetDateString(CDate(Eval("QUD_DATE")), "dd/MM/yyyy"))
             literal.SetDataBoundString(3, Convert.ToString(IIf(Not IsDBNull(Eval("SUC_NAME")), "style='width: 10%;'", "style='width: 10%;color: #1F30E4;'"), CultureInfo.CurrentCulture))
             literal.SetDataBoundString(4, HttpUtility.HtmlEncode(Convert.ToString(IIf(Not IsDBNull(Eval("SUC_NAME")), Eval("SUC_NAME"), Eval("MFC_DESC")), CultureInfo.CurrentCulture)))
             literal.SetDataBoundString(5, Convert.ToString(IIf(Not IsDBNull(Eval("QUC_DESC")), Eval("QUC_DESC"), ""), CultureInfo.CurrentCulture))
