@@ -1,4 +1,4 @@
-''' <summary>Jobs 3, 4, 5, 11, 12 and 13 in a browser: Debian's headless Chromium drives the page and its scripts.</summary>
+''' <summary>The page in a browser, its scripts included: look-ups, the entry row's sums, the grid and search tables, the Alt keys, the calendar and the messages, in Debian's headless Chromium.</summary>
 Public Class BrowserTests
     Implements IDisposable
 

@@ -1,4 +1,4 @@
-''' <summary>Job 4: the item grid, its entry row and the totals.</summary>
+''' <summary>The item grid, its entry row and the totals.</summary>
 Public Class GridTests
 
     Private Shared Function PageWithTwoRows() As PageClient

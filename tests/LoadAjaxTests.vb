@@ -1,4 +1,4 @@
-''' <summary>Job 3: the look-ups that the search boxes call while the user types.</summary>
+''' <summary>The look-ups that the search boxes call while the user types.</summary>
 Public Class LoadAjaxTests
 
     <Fact>

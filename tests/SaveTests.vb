@@ -1,4 +1,4 @@
-''' <summary>Jobs 5 and 6: saving a new quotation, and editing a saved one with a reason.</summary>
+''' <summary>Saving a new quotation, and editing a saved one with a reason.</summary>
 Public Class SaveTests
 
     Friend Shared Function NewManufacturerQuotation() As PageClient

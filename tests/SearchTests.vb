@@ -1,4 +1,4 @@
-''' <summary>Jobs 7 to 10: viewing and searching saved quotations, opening one, New, and Delete.</summary>
+''' <summary>Viewing and searching saved quotations, opening one, New, and Delete.</summary>
 Public Class SearchTests
 
     ''' <summary>Saves quotation 1 for Acme Labs and 2 for Medline Distributors today, and 3 for Beta Pharmaceuticals dated 01/01/2020.</summary>
