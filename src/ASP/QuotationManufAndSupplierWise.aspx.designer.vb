@@ -375,7 +375,6 @@ Namespace ASP
             txtDtae = CreateText("txtDtae", "style", "width: 35%;", "class", "ReadOnly", "readonly", "readonly")
             RadManufWise = CreateWiseRadio("RadManufWise", "Manufacturer Wise", True)
             RadSupplierWise = CreateWiseRadio("RadSupplierWise", "Supplier Wise", False)
-            BuildManufSupplierLabel()
             txtManufacturer = CreateText("txtManufacturer", "autofocus", "", "autocomplete", "off", "style", "width: 70%;", "class", "Mandatory")
             HidManufacturer = CreateHidden("HidManufacturer")
             txtSupplier = CreateText("txtSupplier", "style", "width: 70%;", "class", "Mandatory")
@@ -404,7 +403,7 @@ Namespace ASP
                 FooterBreak,
                 RadSupplierWise,
                 FieldBreak & FieldNext,
-                labManufSupplier,
+                BuildManufSupplierLabel(),
                 FieldNext,
                 txtManufacturer,
                 FieldBreak,
